@@ -583,6 +583,31 @@ Public Module classDJmp3
 
     End Sub
 
+    ''' <summary>
+    ''' Same guard and light as dj_PowerOff, but the ramp runs in a clsPowerOff on its own thread and
+    ''' zThreadComplete stops the deck; the worker thread touches no form.
+    ''' </summary>
+    Public Sub dj_PowerOff2(ByVal iDeck As Int32)
+
+        If iThreadHold = 0 Then
+            baseDeck(iDeck).TurnTable.onTToff = True
+            iThreadHold = iDeck
+            bPowerOff = New clsPowerOff
+            bPowerOff.SetDeck = iDeck
+            tt = New System.Threading.Thread(AddressOf bPowerOff.PowerDeckOff)
+            tt.Start()
+            frmDECKS.cmdPowerOff.Image = frmDECKS.ILlights.Images(19)
+            frmDECKS.cmdPowerOff.SizeMode = PictureBoxSizeMode.StretchImage
+        Else
+            If iDeck = 1 Then
+                frmDECKS.lblDisplay1.Text = " UNABLE!"
+            Else
+                frmDECKS.lblDisplay2.Text = " UNABLE!"
+            End If
+        End If
+
+    End Sub
+
 #End Region
 
 #Region " set track loop "

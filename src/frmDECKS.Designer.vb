@@ -439,7 +439,7 @@
         'frmDECKS
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(192.0!, 192.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.AutoValidate = System.Windows.Forms.AutoValidate.Disable
         Me.BackColor = System.Drawing.SystemColors.Desktop
         Me.ClientSize = New System.Drawing.Size(480, 780)

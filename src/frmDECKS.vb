@@ -231,7 +231,7 @@ Public Class frmDECKS
 
             Try
                 PictureBox1.Image.Dispose()
-                PictureBox1.Image = New Bitmap(GetAppPath() & "\skin_vga.png")
+                PictureBox1.Image = New Bitmap(System.IO.Path.Combine(GetAppPath(), "skin_vga.png"))
                 PictureBox1.Refresh()
 
                 ' 99 marks the landscape skin as loaded. If loading fails, SkinMode stays 1.
@@ -1244,6 +1244,24 @@ NewBrowserDeck2:
 
     Private Sub tmrKeyWait_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrKeyWait.Tick
         bKeyFlag = False
+    End Sub
+
+    ''' <summary>
+    ''' Every 60 s: a registered copy stops the timer; otherwise the fifth minute of demo use shows
+    ''' the Login nag.
+    ''' </summary>
+    Private Sub tmrTt_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrTt.Tick
+        Dim OSreg As New mixHDJ.reg
+        If PassSec(OSreg.ReturnDeviceID, mSettings.RegCode) = True Then
+            tmrTt.Enabled = False
+            Exit Sub
+        End If
+
+        Tilt += 1
+        If Tilt = 5 Then
+            Dim frmLogin As New Login
+            frmLogin.ShowDialog()
+        End If
     End Sub
 
     ''' <summary>

@@ -202,7 +202,7 @@ Module modDialog
         i = 0
         i = Len(sFolder)
         While i >= 1
-            If Mid(sFolder, i, 1) = "\" Then
+            If Mid(sFolder, i, 1) = "\" Or Mid(sFolder, i, 1) = System.IO.Path.DirectorySeparatorChar Then
                 If Len(Mid(sFolder, 1, i - 1)) > 1 Then
                     Return Mid(sFolder, 1, i - 1)
                 End If

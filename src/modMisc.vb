@@ -6,6 +6,7 @@ Module modMisc
 
     Public tDefaultDir As String
     Public mSettings As New tSettings
+    Public Tilt As Integer
 
     Public Function CEGetSetting(ByRef strError As Object, _
                               ByVal APPNAME As String, _
@@ -59,7 +60,7 @@ Module modMisc
     Public Function GetAppPath() As String
         Dim myAssembly As System.Reflection.Assembly
         myAssembly = System.Reflection.Assembly.GetExecutingAssembly()
-        GetAppPath = Path.GetDirectoryName(myAssembly.GetName().CodeBase)
+        GetAppPath = Path.GetDirectoryName(New Uri(myAssembly.GetName().CodeBase).LocalPath)
 
     End Function
 

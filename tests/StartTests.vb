@@ -1,0 +1,14 @@
+Public Class StartTests
+    <Fact>
+    Sub StartShowsBothDecksWithSoundReady()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   Assert.Equal("Version: 1.3.5", decks.lblVersion.Text)
+                   Assert.True(decks.Splash.Visible)
+                   Fire(decks.tmr100, "Tick")
+                   Assert.Equal("Click to load deck A", decks.lblDisplay1.Text)
+                   Assert.Equal("Click to load deck B", decks.lblDisplay2.Text)
+                   Assert.Equal(44100, dj_GetPitch(1))
+               End Sub)
+    End Sub
+End Class
