@@ -63,7 +63,7 @@ Module modDialog
             Dim afArrayOfFiles() As System.IO.FileInfo = ParentDir.GetFiles("*.mp3")
 
 
-            Dim writeStream As New System.IO.FileStream(sDir & "\HDJ.dat", System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            Dim writeStream As New System.IO.FileStream(sDir & "\hdj.dat", System.IO.FileMode.Create, System.IO.FileAccess.Write)
             Dim streamWriter As New System.IO.StreamWriter(writeStream)
             For Each CurrentFile In afArrayOfFiles
                 sItem = System.Math.Round(CurrentFile.Length / 1024).ToString

@@ -11,4 +11,19 @@ Public Class StartTests
                    Assert.Equal(44100, dj_GetPitch(1))
                End Sub)
     End Sub
+
+    <Fact>
+    Sub VgaFormGetsTheLandscapeSkin()
+        Ui.Run(Sub()
+                   Dim message As String = ""
+                   Dim watch As Timer = WhenMessage(Sub(text) message = text)
+                   Dim decks As frmDECKS = Restart(Sub(form)
+                                                       form.WindowState = FormWindowState.Normal
+                                                       form.Size = New Drawing.Size(480, 640)
+                                                   End Sub)
+                   watch.Stop()
+                   Assert.Equal("", message)
+                   Assert.Equal(242, decks.cmdPlay.Top)
+               End Sub)
+    End Sub
 End Class

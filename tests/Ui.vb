@@ -47,7 +47,6 @@ Friend Module Ui
 
     ''' <summary>Starts the program's deck screen anew, with no saved settings.</summary>
     Function StartDecks() As frmDECKS
-        Global.mixHDJ.My.MyProject.Forms.frmDECKS = Nothing
         For Each f As String In Directory.GetFiles(GetAppPath(), "*.dat")
             File.Delete(f)
         Next
@@ -56,11 +55,19 @@ Friend Module Ui
     End Function
 
     ''' <summary>Closes the deck screen and starts it again, keeping the saved settings.</summary>
-    Function Restart() As frmDECKS
+    Function Restart(Optional ByVal beforeLoad As Action(Of frmDECKS) = Nothing) As frmDECKS
+        Dim previous As frmDECKS = Global.mixHDJ.My.MyProject.Forms.m_frmDECKS
+        If previous IsNot Nothing Then
+            ' The designer puts the timers in no container, so they would go on ticking.
+            For Each field As FieldInfo In GetType(frmDECKS).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
+                If field.FieldType Is GetType(System.Windows.Forms.Timer) Then DirectCast(field.GetValue(previous), System.Windows.Forms.Timer).Enabled = False
+            Next
+        End If
         Global.mixHDJ.My.MyProject.Forms.frmDECKS = Nothing
         LSmode = True : LSsplit1 = False : LSmixer1 = False
         xFader = 0 : bKeyFlag = False : Tilt = 0
         Dim decks As frmDECKS = Global.mixHDJ.My.MyProject.Forms.frmDECKS
+        If beforeLoad IsNot Nothing Then beforeLoad(decks)
         decks.Show()
         Application.DoEvents()
         Return decks
@@ -83,7 +90,7 @@ Friend Module Ui
     End Sub
 
     ''' <summary>Does what the user does on a form of type T once the program shows it.</summary>
-    Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
+    Function WhenShown(Of T As Form)(ByVal action As Action(Of T)) As System.Windows.Forms.Timer
         Dim poll As New System.Windows.Forms.Timer With {.Interval = 50}
         AddHandler poll.Tick, Sub()
                                   For Each f As Form In Application.OpenForms
@@ -95,7 +102,62 @@ Friend Module Ui
                                   Next
                               End Sub
         poll.Start()
+        Return poll
+    End Function
+
+    ''' <summary>Does something once, while the program waits in a loop of its own.</summary>
+    Sub Later(ByVal ms As Integer, ByVal action As Action)
+        Dim once As New System.Windows.Forms.Timer With {.Interval = ms}
+        AddHandler once.Tick, Sub()
+                                  once.Stop()
+                                  action()
+                              End Sub
+        once.Start()
     End Sub
+
+    ''' <summary>Opens the track browser from a deck's display and lets the user act in it.</summary>
+    Sub Browse(ByVal display As LinkLabel, ByVal action As Action(Of frmDialog))
+        WhenShown(Of frmDialog)(action)
+        Fire(display, "Click")
+    End Sub
+
+    Sub Pick(ByVal browser As frmDialog, ByVal item As String)
+        browser.ListBox1.SelectedIndex = browser.ListBox1.Items.IndexOf(item)
+    End Sub
+
+    ''' <summary>Loads a new track of the given length into deck A (1) or B (2) through the browser.</summary>
+    Sub LoadTrack(ByVal decks As frmDECKS, ByVal deck As Integer, ByVal seconds As Integer)
+        Dim folder As String = NewFolder("deck" & deck)
+        WriteMp3(Path.Combine(folder, "track.mp3"), seconds)
+        mSettings.LastDir = folder
+        Browse(If(deck = 1, decks.lblDisplay1, decks.lblDisplay2), Sub(browser) Pick(browser, "track"))
+    End Sub
+
+    ''' <summary>Reads and closes the next message box that the program shows.</summary>
+    Function WhenMessage(ByVal action As Action(Of String)) As System.Windows.Forms.Timer
+        Dim poll As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler poll.Tick, Sub()
+                                  For Each f As Form In Application.OpenForms
+                                      If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                                          poll.Stop()
+                                          Dim text As Object = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
+                                          f.Close()
+                                          action(CStr(text))
+                                          Exit For
+                                      End If
+                                  Next
+                              End Sub
+        poll.Start()
+        Return poll
+    End Function
+
+    ''' <summary>A new empty folder for a test's files.</summary>
+    Function NewFolder(ByVal name As String) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "mixHDJ-tests", name)
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
 
     ''' <summary>Writes an MP3 file of MPEG-1 layer III frames, 128 kbit/s at 44100 Hz.</summary>
     Sub WriteMp3(ByVal path As String, ByVal seconds As Integer)
