@@ -945,8 +945,11 @@ NewBrowserDeck2:
 
     Private Sub cmdPowerOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPowerOff.Click
 
-        ' The running pitch is kept in CurrentTPitch before dj_PowerOff2.
-        baseDeck(iCurrentDeck).TurnTable.CurrentTPitch = dj_GetPitch(iCurrentDeck)
+        ' The running pitch is kept in CurrentTPitch before dj_PowerOff2; during a power-off the
+        ' channel frequency is mid-ramp, so the saved pitch is left alone.
+        If baseDeck(iCurrentDeck).TurnTable.onTToff = False Then
+            baseDeck(iCurrentDeck).TurnTable.CurrentTPitch = dj_GetPitch(iCurrentDeck)
+        End If
         dj_PowerOff2(iCurrentDeck)
     End Sub
 

@@ -162,7 +162,7 @@ Partial Public Class frmDialog
     End Sub
 
     Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHandsetMode.Click
-        classDJmp3.LSsplit1 = False : classDJmp3.LSmode = True
+        classDJmp3.LSsplit1 = False : classDJmp3.LSmode = True : classDJmp3.LSmixer1 = False
         mnuHandsetMode.Checked = True
         mnuMixerMode.Checked = False
         mnuSplit1Mode.Checked = False
@@ -171,7 +171,7 @@ Partial Public Class frmDialog
     End Sub
 
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSplit1Mode.Click
-        classDJmp3.LSmode = False : classDJmp3.LSsplit1 = True
+        classDJmp3.LSmode = False : classDJmp3.LSsplit1 = True : classDJmp3.LSmixer1 = False
         mnuHandsetMode.Checked = False
         mnuMixerMode.Checked = False
         mnuSplit1Mode.Checked = True
@@ -180,7 +180,7 @@ Partial Public Class frmDialog
     End Sub
 
     Private Sub mnuMixerMode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMixerMode.Click
-        classDJmp3.LSmode = False : classDJmp3.LSmixer1 = True
+        classDJmp3.LSmode = False : classDJmp3.LSmixer1 = True : classDJmp3.LSsplit1 = False
         mnuHandsetMode.Checked = False
         mnuMixerMode.Checked = True
         mnuSplit1Mode.Checked = False

@@ -65,8 +65,16 @@ Public Class LoadTests
                    Assert.False(LSmode)
                    Assert.True(LSsplit1)
 
+                   Dim checkedOnOpen As Boolean
                    Browse(decks.lblDisplay1, Sub(browser)
-                                     Assert.True(browser.mnuSplit1Mode.Checked)
+                                     checkedOnOpen = browser.mnuSplit1Mode.Checked
+                                     browser.mnuMixerMode.PerformClick()
+                                     browser.mnuSplit1Mode.PerformClick()
+                                     browser.mnuCancel.PerformClick()
+                                 End Sub)
+                   Assert.True(checkedOnOpen)
+                   Assert.False(LSmixer1)
+                   Browse(decks.lblDisplay1, Sub(browser)
                                      browser.mnuHandsetMode.PerformClick()
                                      browser.mnuCancel.PerformClick()
                                  End Sub)

@@ -64,10 +64,16 @@ Friend Module Ui
             Next
         End If
         Global.mixHDJ.My.MyProject.Forms.frmDECKS = Nothing
+        If baseDeck IsNot Nothing Then
+            dj_StreamClose(1)
+            dj_StreamClose(2)
+        End If
         LSmode = True : LSsplit1 = False : LSmixer1 = False
         xFader = 0 : bKeyFlag = False : Tilt = 0
         Dim decks As frmDECKS = Global.mixHDJ.My.MyProject.Forms.frmDECKS
         If beforeLoad IsNot Nothing Then beforeLoad(decks)
+        ' The screen's pointer is kept off the form: the knobs follow any mouse move over them.
+        Cursor.Position = New Drawing.Point(0, 0)
         decks.Show()
         Application.DoEvents()
         Return decks
@@ -86,6 +92,14 @@ Friend Module Ui
         Do While Now < until
             Application.DoEvents()
             Thread.Sleep(5)
+        Loop
+    End Sub
+
+    ''' <summary>Lets the program run until the condition holds, five seconds at most.</summary>
+    Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim until As Date = Now.AddSeconds(5)
+        Do Until condition() OrElse Now > until
+            Wait(20)
         Loop
     End Sub
 

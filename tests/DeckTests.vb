@@ -1,0 +1,352 @@
+Public Class DeckTests
+    <Fact>
+    Sub LightsAndTheOtherDisplaySwitchTheActiveDeck()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   Fire(decks.cmdLight4, "Click")
+                   Assert.Equal(2, iCurrentDeck)
+                   Assert.Equal("DECK ACTIVE", decks.lblTime2.Text)
+                   Assert.Equal(Drawing.Color.LightBlue, decks.lblDisplay2.ForeColor)
+                   Assert.Equal(Drawing.Color.Gray, decks.lblDisplay1.ForeColor)
+                   Fire(decks.lblDisplay1, "Click")
+                   Assert.Equal(1, iCurrentDeck)
+                   Assert.Equal(Drawing.Color.LightBlue, decks.lblDisplay1.ForeColor)
+                   Fire(decks.cmdLight4, "Click")
+                   Fire(decks.cmdLight1, "Click")
+                   Assert.Equal(1, iCurrentDeck)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub PlayRunsPauseSlowsDownAndTheTrackEnds()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   Fire(decks.cmdPlay, "MouseDown")
+                   Assert.Equal("Load Track First", decks.lblDisplay1.Text)
+
+                   LoadTrack(decks, 1, 3)
+                   Fire(decks.cmdPlay, "MouseDown")
+                   Assert.Equal("Play", decks.lblTime1.Text)
+                   Wait(1300)
+                   Fire(decks.tmr100, "Tick")
+                   Assert.Equal("00:00:01", decks.lblTime1.Text)
+                   Assert.Equal("0.00%", decks.lblPitch1.Text)
+                   Assert.True(decks.PB1.Value > 0)
+
+                   Fire(decks.cmdPlay, "MouseDown")
+                   Assert.Equal("Paused", decks.lblTime1.Text)
+                   Wait(100)
+                   Assert.True(dj_GetPitch(1) < 44100)
+                   Wait(600)
+                   Dim stoppedAt As Integer = dj_GetPosition(1)
+                   Wait(200)
+                   Assert.Equal(stoppedAt, dj_GetPosition(1))
+                   Assert.Equal(44100, dj_GetPitch(1))
+                   Assert.True(baseDeck(1).TurnTable.OnPause)
+
+                   Fire(decks.cmdPlay, "MouseDown")
+                   Wait(2500)
+                   Fire(decks.tmr100, "Tick")
+                   Assert.True(baseDeck(1).TurnTable.Stopped)
+                   Assert.False(baseDeck(1).TurnTable.OnPlay)
+                   Assert.Equal(baseDeck(1).Track.TrackLength, dj_GetPosition(1))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub CuePlaysWhileHeldAndStopsOnRelease()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   LoadTrack(decks, 1, 10)
+                   Fire(decks.cmdCue, "MouseDown")
+                   Assert.True(baseDeck(1).TurnTable.OnPlay)
+                   Wait(300)
+                   Fire(decks.cmdCue, "MouseUp")
+                   Assert.Equal("Cue", decks.lblTime1.Text)
+                   Assert.True(baseDeck(1).TurnTable.Stopped)
+                   Dim position As Integer = dj_GetPosition(1)
+                   Assert.True(position > 0)
+                   Wait(200)
+                   Assert.Equal(position, dj_GetPosition(1))
+                   Fire(decks.cmdCue, "MouseDown")
+                   Assert.True(dj_GetPosition(1) < position)
+                   Fire(decks.cmdCue, "MouseUp")
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub PlatterButtonsNudgeWhilePlayingAndStutterWhileStopped()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   LoadTrack(decks, 1, 10)
+                   Later(200, Sub() Fire(decks.pTpu1, "MouseUp"))
+                   Fire(decks.pTpu1, "MouseDown")
+                   Assert.Equal(1250, baseDeck(1).TurnTable.Cue1)
+                   Wait(200)
+                   Assert.False(baseDeck(1).TurnTable.OnPlay)
+                   Assert.Equal(1250, dj_GetPosition(1))
+                   Later(200, Sub() Fire(decks.pTpd1, "MouseUp"))
+                   Fire(decks.pTpd1, "MouseDown")
+                   Assert.Equal(0, baseDeck(1).TurnTable.Cue1)
+                   Wait(200)
+
+                   Fire(decks.cmdPlay, "MouseDown")
+                   Fire(decks.pTpd1, "MouseDown")
+                   Assert.Equal(44100 - 1650, dj_GetPitch(1))
+                   Fire(decks.pTpd1, "MouseUp")
+                   Assert.Equal(44100, dj_GetPitch(1))
+                   Fire(decks.pTpu1, "MouseDown")
+                   Assert.Equal(44100 + 1650, dj_GetPitch(1))
+                   Fire(decks.pTpu1, "MouseUp")
+                   Assert.Equal(44100, dj_GetPitch(1))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub PitchButtonsStepThePitch()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   LoadTrack(decks, 1, 10)
+                   Fire(decks.Ppd1, "MouseDown")
+                   Assert.Equal("Pitch Down -", decks.lblTime1.Text)
+                   Assert.Equal(44100 - 125, dj_GetPitch(1))
+                   Fire(decks.Ppu1, "MouseDown")
+                   Fire(decks.Ppu1, "MouseDown")
+                   Assert.Equal("Pitch Up +", decks.lblTime1.Text)
+                   Assert.Equal(44100 + 125, dj_GetPitch(1))
+                   Fire(decks.tmr100, "Tick")
+                   Assert.Equal("0.28%", decks.lblPitch1.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub PitchKnobSetsThePitchWithinEightPercent()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   Fire(decks.PitchKnob, "MouseDown")
+                   Assert.Equal("Load Track First", decks.lblDisplay1.Text)
+                   LoadTrack(decks, 1, 10)
+                   Assert.Equal(509, decks.PitchKnob.Top)
+                   Fire(decks.PitchKnob, "MouseDown")
+                   Fire(decks.PitchKnob, "MouseMove", 20, 500)
+                   Assert.Equal(595, decks.PitchKnob.Top)
+                   Assert.Equal(47628, dj_GetPitch(1))
+                   Fire(decks.PitchKnob, "MouseMove", 20, -500)
+                   Assert.Equal(423, decks.PitchKnob.Top)
+                   Assert.Equal(40572, dj_GetPitch(1))
+                   Fire(decks.PitchKnob, "DoubleClick")
+                   Assert.Equal(510, decks.PitchKnob.Top)
+                   Assert.Equal(44100, dj_GetPitch(1))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub CrossfaderSetsTheVolumes()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   Fire(decks.xKnob, "MouseDown")
+                   Fire(decks.xKnob, "MouseMove", 500)
+                   Assert.Equal(255, xFader)
+                   Assert.Equal(399, decks.xKnob.Left)
+                   Assert.Equal(255, dj_GetVol(2))
+                   Assert.Equal(0, dj_GetVol(1))
+                   Fire(decks.xKnob, "MouseMove", -500)
+                   Assert.Equal(0, xFader)
+                   Assert.Equal(0, dj_GetVol(2))
+                   Assert.Equal(255, dj_GetVol(1))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub AutofadeRunsToTheOtherSideAndStopsOnATap()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   LoadTrack(decks, 1, 30)
+                   LoadTrack(decks, 2, 30)
+                   Fire(decks.cmdPlay, "MouseDown")
+                   Fire(decks.cmdLight1, "Click")
+                   Wait(1300)
+                   Fire(decks.cmdPlay, "MouseDown")
+                   Fire(decks.cmdAutofade, "MouseDown")
+                   Fire(decks.cmdAutofade, "MouseUp")
+                   Assert.Equal("AUTO FADE ENGAGED", decks.lblDisplay1.Text)
+                   WaitFor(Function() xFader > 0)
+                   Dim reached As Integer = xFader
+                   Assert.True(reached > 0)
+                   Fire(decks.cmdAutofade, "MouseDown")
+                   Fire(decks.cmdAutofade, "MouseUp")
+                   Assert.False(decks.tmrAutoFade.Enabled)
+                   Wait(200)
+                   Assert.Equal(reached, xFader)
+                   Assert.Equal(255 - xFader, dj_GetVol(1))
+               End Sub)
+    End Sub
+
+    ''' <summary>Holds the autofade button for a second, then presses the given buttons in turn.</summary>
+    Private Shared Sub SetFadeTime(ByVal decks As frmDECKS, ByVal ParamArray presses As Tuple(Of Control, String)())
+        Fire(decks.cmdAutofade, "MouseDown")
+        Fire(decks.tmrFadeMode, "Tick")
+        Dim delay As Integer = 0
+        For Each press As Tuple(Of Control, String) In presses
+            delay += 100
+            Later(delay, Sub() Fire(press.Item1, press.Item2))
+        Next
+        Fire(decks.cmdAutofade, "MouseUp")
+    End Sub
+
+    <Fact>
+    Sub AutofadeTimeIsSetSavedOrCancelled()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   SetFadeTime(decks, Tuple.Create(Of Control, String)(decks.Ppu1, "MouseDown"), Tuple.Create(Of Control, String)(decks.pTpu1, "MouseDown"), Tuple.Create(Of Control, String)(decks.pTpu1, "MouseUp"))
+                   Assert.Equal("AUTO FADE SAVED", decks.lblDisplay2.Text)
+                   Assert.Equal(51, decks.tmrAutoFade.Interval)
+
+                   SetFadeTime(decks, Tuple.Create(Of Control, String)(decks.Ppd1, "MouseDown"), Tuple.Create(Of Control, String)(decks.Ppd1, "MouseDown"), Tuple.Create(Of Control, String)(decks.pTpd1, "MouseDown"))
+                   Assert.Equal("CANCELLED SAVE", decks.lblDisplay2.Text)
+                   decks = Restart()
+                   Assert.Equal(51, decks.tmrAutoFade.Interval)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub PowerOffWindsTheDeckDownAndRestoresItsPitch()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   LoadTrack(decks, 1, 30)
+                   Fire(decks.cmdPlay, "MouseDown")
+                   dj_SetPitch(1, 8000)
+                   Fire(decks.cmdPowerOff, "Click")
+                   Assert.True(baseDeck(1).TurnTable.onTToff)
+                   Wait(300)
+                   Assert.True(dj_GetPitch(1) < 8000)
+                   Fire(decks.cmdPowerOff, "Click")
+                   Assert.Equal(" UNABLE!", decks.lblDisplay1.Text)
+                   Fire(decks.cmdLight4, "Click")
+                   Fire(decks.cmdPowerOff, "Click")
+                   Assert.Equal(" UNABLE!", decks.lblDisplay2.Text)
+                   Fire(decks.cmdLight1, "Click")
+                   Wait(2000)
+                   Assert.False(baseDeck(1).TurnTable.onTToff)
+                   Assert.True(baseDeck(1).TurnTable.Stopped)
+                   Assert.Equal(8000, dj_GetPitch(1))
+                   Fire(decks.cmdPowerOff, "Click")
+                   Assert.True(baseDeck(1).TurnTable.onTToff)
+                   Wait(2000)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub ForwardAndRewindJumpOnlyWithTheCrossfaderOnTheDecksSide()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   LoadTrack(decks, 1, 30)
+                   Fire(decks.cmdForward, "MouseDown")
+                   Assert.Equal(0, dj_GetPosition(1))
+                   Fire(decks.xKnob, "MouseDown")
+                   Fire(decks.xKnob, "MouseMove", 500)
+                   For press As Integer = 1 To 2
+                       Fire(decks.cmdForward, "MouseDown")
+                       Fire(decks.cmdForward, "MouseUp")
+                   Next
+                   Assert.Equal("Forward", decks.lblPitch2.Text)
+                   Assert.Equal(2 * 48510, dj_GetPosition(1))
+                   Fire(decks.cmdRewind, "MouseDown")
+                   Assert.Equal("Rewind", decks.lblPitch1.Text)
+                   Assert.Equal(2 * 48510 - 58212, dj_GetPosition(1))
+                   Assert.True(decks.tmrSkip.Enabled)
+                   Fire(decks.tmrSkip, "Tick")
+                   Assert.Equal(2 * 48510 - 58212, dj_GetPosition(1))
+                   Fire(decks.cmdRewind, "MouseUp")
+                   Assert.False(decks.tmrSkip.Enabled)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub PlatterTapCyclesTheRange()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   Fire(decks.Platter, "Click")
+                   Assert.Equal("RANGE: 2", decks.lblTime2.Text)
+                   Assert.Equal({50, 75, 850}, {iPitchRange, iCueRange, PITCH_NUDGE})
+                   Fire(decks.Platter, "Click")
+                   Assert.Equal({10, 20, 500}, {iPitchRange, iCueRange, PITCH_NUDGE})
+                   Fire(decks.Platter, "Click")
+                   Assert.Equal("RANGE: 1", decks.lblTime2.Text)
+                   Assert.Equal({125, 125, 1650}, {iPitchRange, iCueRange, PITCH_NUDGE})
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub ScratchScreenScratchesPlaysAndClosesOnASwipe()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   LoadTrack(decks, 1, 30)
+                   Fire(decks.cmdPlay, "MouseDown")
+                   Wait(1300)
+                   Dim seen As New List(Of Integer)
+                   Dim locked As Boolean
+                   WhenShown(Of frmScratch)(Sub(scratch)
+                                                Fire(scratch.pbPlatter, "MouseDown", 200, 400)
+                                                Fire(scratch.pbPlatter, "MouseMove", 200, 410)
+                                                seen.AddRange({dj_GetPitch(1), dj_GetVol(1)})
+                                                Fire(scratch.pbPlatter, "MouseUp", 200, 410)
+                                                seen.Add(dj_GetPitch(1))
+                                                Fire(scratch.pbExitScratch, "Click")
+                                                locked = scratch.lblScratch.Visible
+                                                Fire(scratch.PictureBox1, "MouseDown")
+                                                Fire(scratch.pbExitScratch, "MouseDown", 30, 80)
+                                                Fire(scratch.pbExitScratch, "MouseMove", 280, 80)
+                                            End Sub)
+                   Fire(decks.Platter, "MouseDown")
+                   Fire(decks.tmrKeyWait, "Tick")
+                   Fire(decks.Platter, "MouseUp")
+                   Assert.Equal({30000, 150, 44100}, seen)
+                   Assert.False(locked)
+                   Assert.True(baseDeck(1).TurnTable.OnPause)
+                   Assert.True(decks.tmr100.Enabled)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub BlankPlatterHeldScratchesWithThePlatterRightButton()
+        Ui.Run(Sub()
+                   Dim decks As frmDECKS = StartDecks()
+                   LoadTrack(decks, 1, 30)
+                   Fire(decks.cmdPlatterBlank, "MouseDown")
+                   Fire(decks.tmrKeyWait, "Tick")
+                   Fire(decks.cmdPlatterBlank, "MouseUp")
+                   Fire(decks.tmrPlatter, "Tick")
+                   Assert.False(decks.Platter.Visible)
+                   Fire(decks.pTpu1, "MouseDown", 10, 50)
+                   Assert.Equal(0, dj_GetPitch(1))
+                   Fire(decks.pTpu1, "MouseMove", 10, 60)
+                   Assert.Equal(40000, dj_GetPitch(1))
+                   Fire(decks.pTpu1, "MouseUp", 10, 60)
+                   Assert.Equal(44100, dj_GetPitch(1))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub ExitEndsTheProgramOnlyWhenHeld()
+        ' The program runs its own message loop here, as from its start, for Application.Exit ends it.
+        Dim decks As frmDECKS = Nothing
+        Dim shown As String = ""
+        Dim runsOn As Boolean = True
+        Dim program As New Threading.Thread(Sub()
+                                                decks = StartDecks()
+                                                Fire(decks.cmdExit, "MouseDown")
+                                                shown = decks.lblDisplay1.Text
+                                                Fire(decks.cmdExit, "MouseUp")
+                                                runsOn = decks.tmrExit.Enabled
+                                                Fire(decks.cmdExit, "MouseDown")
+                                                Application.Run(decks)
+                                            End Sub)
+        program.SetApartmentState(Threading.ApartmentState.STA)
+        program.Start()
+        Assert.True(program.Join(10000))
+        Assert.Equal("POWER OFF" & vbCrLf & "HOLD FOR 3 SECS", shown)
+        Assert.False(runsOn)
+        Assert.True(decks.IsDisposed)
+    End Sub
+End Class
