@@ -103,20 +103,25 @@ Friend Module Ui
         Loop
     End Sub
 
-    ''' <summary>Does what the user does on a form of type T once the program shows it.</summary>
-    Function WhenShown(Of T As Form)(ByVal action As Action(Of T)) As System.Windows.Forms.Timer
+    ''' <summary>Acts once on the first visible form that matches, when the program shows it.</summary>
+    Private Function WhenOpen(ByVal match As Func(Of Form, Boolean), ByVal action As Action(Of Form)) As System.Windows.Forms.Timer
         Dim poll As New System.Windows.Forms.Timer With {.Interval = 50}
         AddHandler poll.Tick, Sub()
                                   For Each f As Form In Application.OpenForms
-                                      If TypeOf f Is T AndAlso f.Visible Then
+                                      If f.Visible AndAlso match(f) Then
                                           poll.Stop()
-                                          action(DirectCast(f, T))
+                                          action(f)
                                           Exit For
                                       End If
                                   Next
                               End Sub
         poll.Start()
         Return poll
+    End Function
+
+    ''' <summary>Does what the user does on a form of type T once the program shows it.</summary>
+    Function WhenShown(Of T As Form)(ByVal action As Action(Of T)) As System.Windows.Forms.Timer
+        Return WhenOpen(Function(f) TypeOf f Is T, Sub(f) action(DirectCast(f, T)))
     End Function
 
     ''' <summary>Does something once, while the program waits in a loop of its own.</summary>
@@ -149,20 +154,12 @@ Friend Module Ui
 
     ''' <summary>Reads and closes the next message box that the program shows.</summary>
     Function WhenMessage(ByVal action As Action(Of String)) As System.Windows.Forms.Timer
-        Dim poll As New System.Windows.Forms.Timer With {.Interval = 50}
-        AddHandler poll.Tick, Sub()
-                                  For Each f As Form In Application.OpenForms
-                                      If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
-                                          poll.Stop()
-                                          Dim text As Object = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
-                                          f.Close()
-                                          action(CStr(text))
-                                          Exit For
-                                      End If
-                                  Next
-                              End Sub
-        poll.Start()
-        Return poll
+        Return WhenOpen(Function(f) f.GetType().Name = "MessageBoxForm",
+                        Sub(f)
+                            Dim text As Object = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
+                            f.Close()
+                            action(CStr(text))
+                        End Sub)
     End Function
 
     ''' <summary>A new empty folder for a test's files.</summary>
