@@ -114,18 +114,6 @@ Public Class DeckRuleTests
                End Sub)
     End Sub
 
-    ''' <summary>Holds the autofade button for a second, then presses a pitch button a number of times and saves.</summary>
-    Private Shared Sub SetFadeTime(ByVal decks As frmDECKS, ByVal button As Control, ByVal presses As Integer)
-        Fire(decks.cmdAutofade, "MouseDown")
-        Fire(decks.tmrFadeMode, "Tick")
-        For press As Integer = 1 To presses
-            Later(50 * press, Sub() Fire(button, "MouseDown"))
-        Next
-        Later(50 * presses + 50, Sub() Fire(decks.pTpu1, "MouseDown"))
-        Later(50 * presses + 100, Sub() Fire(decks.pTpu1, "MouseUp"))
-        Fire(decks.cmdAutofade, "MouseUp")
-    End Sub
-
     <Fact>
     Sub AutofadeTimeStaysBetweenFiveAndSixtySeconds()
         Ui.Run(Sub()

@@ -183,27 +183,15 @@ Public Class DeckTests
                End Sub)
     End Sub
 
-    ''' <summary>Holds the autofade button for a second, then presses the given buttons in turn.</summary>
-    Private Shared Sub SetFadeTime(ByVal decks As frmDECKS, ByVal ParamArray presses As Tuple(Of Control, String)())
-        Fire(decks.cmdAutofade, "MouseDown")
-        Fire(decks.tmrFadeMode, "Tick")
-        Dim delay As Integer = 0
-        For Each press As Tuple(Of Control, String) In presses
-            delay += 100
-            Later(delay, Sub() Fire(press.Item1, press.Item2))
-        Next
-        Fire(decks.cmdAutofade, "MouseUp")
-    End Sub
-
     <Fact>
     Sub AutofadeTimeIsSetSavedOrCancelled()
         Ui.Run(Sub()
                    Dim decks As frmDECKS = StartDecks()
-                   SetFadeTime(decks, Tuple.Create(Of Control, String)(decks.Ppu1, "MouseDown"), Tuple.Create(Of Control, String)(decks.pTpu1, "MouseDown"), Tuple.Create(Of Control, String)(decks.pTpu1, "MouseUp"))
+                   SetFadeTime(decks, decks.Ppu1, 1)
                    Assert.Equal("AUTO FADE SAVED", decks.lblDisplay2.Text)
                    Assert.Equal(51, decks.tmrAutoFade.Interval)
 
-                   SetFadeTime(decks, Tuple.Create(Of Control, String)(decks.Ppd1, "MouseDown"), Tuple.Create(Of Control, String)(decks.Ppd1, "MouseDown"), Tuple.Create(Of Control, String)(decks.pTpd1, "MouseDown"))
+                   SetFadeTime(decks, decks.Ppd1, 2, cancel:=True)
                    Assert.Equal("CANCELLED SAVE", decks.lblDisplay2.Text)
                    decks = Restart()
                    Assert.Equal(51, decks.tmrAutoFade.Interval)

@@ -14,9 +14,25 @@ Friend Module Ui
     ''' <summary>An exception that one of the program's event handlers let out.</summary>
     Private HandlerFailure As Exception
 
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+    End Function
+
+    ''' <summary>
+    ''' Waits, ten seconds at most, until the X server takes a connection, and keeps that one open:
+    ''' Windows Forms fails for good if its first connection is refused.
+    ''' </summary>
+    Private Sub WaitForDisplay()
+        Dim until As Date = Now.AddSeconds(10)
+        Do While XOpenDisplay(IntPtr.Zero) = IntPtr.Zero AndAlso Now < until
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
     Sub Run(ByVal body As Action)
         SyncLock Work
             If UiThread Is Nothing Then
+                WaitForDisplay()
                 UiThread = New Thread(Sub()
                                           AddHandler Application.ThreadException, Sub(sender, e) HandlerFailure = e.Exception
                                           For Each job As Action In Work.GetConsumingEnumerable()
@@ -132,6 +148,25 @@ Friend Module Ui
                                   action()
                               End Sub
         once.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Holds the autofade button for a second, presses a pitch button a number of times, then saves
+    ''' with the platter-right button or cancels with the platter-left one.
+    ''' </summary>
+    Sub SetFadeTime(ByVal decks As frmDECKS, ByVal button As Control, ByVal presses As Integer, Optional ByVal cancel As Boolean = False)
+        Fire(decks.cmdAutofade, "MouseDown")
+        Fire(decks.tmrFadeMode, "Tick")
+        For press As Integer = 1 To presses
+            Later(50 * press, Sub() Fire(button, "MouseDown"))
+        Next
+        If cancel Then
+            Later(50 * presses + 50, Sub() Fire(decks.pTpd1, "MouseDown"))
+        Else
+            Later(50 * presses + 50, Sub() Fire(decks.pTpu1, "MouseDown"))
+            Later(50 * presses + 100, Sub() Fire(decks.pTpu1, "MouseUp"))
+        End If
+        Fire(decks.cmdAutofade, "MouseUp")
     End Sub
 
     ''' <summary>Opens the track browser from a deck's display and lets the user act in it.</summary>
