@@ -14,7 +14,7 @@ Public Class Login
             mSettings.RegCode = Me.txtRegistration.Text
             My.Forms.frmDECKS.tmrTt.Enabled = False
             Tilt = -2000
-            Me.Dispose()
+            Me.Close()
         Else
             MsgBox("The registration code you have entered is incorrect")
         End If
@@ -23,7 +23,7 @@ Public Class Login
     Private Sub cmdDemo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDemo.Click
         ' Demo resets Tilt to 0, while a successful registration sets it to -2000 instead.
         Tilt = 0
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Sub LinkLabel1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkLabel1.Click

@@ -1413,6 +1413,7 @@ NewBrowserDeck2:
             ' tmr100 is stopped so UpdateDisplay does not overwrite the seconds readout and prompt
             ' while AFtime is being set. It is turned back on after the loop.
             tmr100.Enabled = False 'for  timing purposes...
+            cmdAutofade.Capture = False
 
             lblDisplay2.Text = "AUTOFADE TIME - Platter Up/Down to adjust value, Platter Right to save"
             ' This loop keeps the UI thread here while bAFset is set. DoEvents lets the platter
@@ -1531,6 +1532,7 @@ NewBrowserDeck2:
         ' This is a fixed top rather than one derived from xPitchTop and xPitchBottom as in
         ' PitchKnob_Reset.
         PitchKnob.Top = 510
+        MouseY = PitchKnob.Top
         dj_SetPitch(iCurrentDeck, baseDeck(iCurrentDeck).Track.OrginalPitch)
     End Sub
 

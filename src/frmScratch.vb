@@ -52,8 +52,8 @@ Public Class frmScratch
     End Sub
     Private Sub pbExitScratch_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pbExitScratch.MouseUp
         tmrExit.Enabled = False
-        ' Restores the pitch saved by the last platter MouseDown.
-        dj_SetPitch(iCurrentDeck, baseDeck(iCurrentDeck).TurnTable.CurrentTPitch)
+        ' Restores the pitch the screen was entered with.
+        dj_SetPitch(iCurrentDeck, EntryPitch)
     End Sub
 
     Private Sub tmrExit_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrExit.Tick

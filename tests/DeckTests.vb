@@ -138,6 +138,9 @@ Public Class DeckTests
                    Fire(decks.PitchKnob, "DoubleClick")
                    Assert.Equal(510, decks.PitchKnob.Top)
                    Assert.Equal(44100, dj_GetPitch(1))
+                   Fire(decks.PitchKnob, "MouseMove", 20, decks.PitchKnob.Height \ 2)
+                   Assert.Equal(510, decks.PitchKnob.Top)
+                   Assert.InRange(dj_GetPitch(1), 43900, 44300)
                End Sub)
     End Sub
 
@@ -276,6 +279,8 @@ Public Class DeckTests
                    Dim seen As New List(Of Integer)
                    Dim locked As Boolean
                    WhenShown(Of frmScratch)(Sub(scratch)
+                                                Fire(scratch.pbExitScratch, "MouseUp")
+                                                seen.Add(dj_GetPitch(1))
                                                 Fire(scratch.pbPlatter, "MouseDown", 200, 400)
                                                 Fire(scratch.pbPlatter, "MouseMove", 200, 410)
                                                 seen.AddRange({dj_GetPitch(1), dj_GetVol(1)})
@@ -290,7 +295,7 @@ Public Class DeckTests
                    Fire(decks.Platter, "MouseDown")
                    Fire(decks.tmrKeyWait, "Tick")
                    Fire(decks.Platter, "MouseUp")
-                   Assert.Equal({30000, 150, 44100}, seen)
+                   Assert.Equal({44100, 30000, 150, 44100}, seen)
                    Assert.False(locked)
                    Assert.True(baseDeck(1).TurnTable.OnPause)
                    Assert.True(decks.tmr100.Enabled)

@@ -22,6 +22,7 @@ Public Class RegistrationTests
                    Assert.Equal("Software code: " & New reg().ReturnDeviceID, code)
                    Assert.Equal(0, Tilt)
                    Assert.True(decks.tmrTt.Enabled)
+                   Assert.True(decks.Enabled)
 
                    watch = WhenShown(Of Login)(Sub(login)
                                                    nags += 1
