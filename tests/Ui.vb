@@ -171,7 +171,9 @@ Friend Module Ui
 
     ''' <summary>Opens the track browser from a deck's display and lets the user act in it.</summary>
     Sub Browse(ByVal display As LinkLabel, ByVal action As Action(Of frmDialog))
-        WhenShown(Of frmDialog)(action)
+        ' The browser's scan lets timers run before its list is filled, so it waits for the list.
+        WhenOpen(Function(f) TypeOf f Is frmDialog AndAlso DirectCast(f, frmDialog).ListBox1.Items.Contains(".. GO BACK"),
+                 Sub(f) action(DirectCast(f, frmDialog)))
         Fire(display, "Click")
     End Sub
 
