@@ -33,7 +33,7 @@ Public Module classDJmp3
     Private Declare Unicode Function fmod_GetChVol Lib "fmodce.dll" Alias "FSOUND_GetVolume" (ByVal channel As Int32) As Int32
     Private Declare Unicode Function fmod_GetTime Lib "fmodce.dll" Alias "FSOUND_Stream_GetTime" (ByVal fStream As IntPtr) As Int32
     Private Declare Unicode Function fmod_SetLoop Lib "fmodce.dll" Alias "FSOUND_Stream_SetLoopPoints" (ByVal fstream As IntPtr, ByVal loopStart As Int32, ByVal loopEnd As Int32) As Boolean
-    Private Declare Unicode Function fmod_SetLoopMode Lib "fmodce.dll" Alias "FSOUND_Stream_SetMode" (ByVal fStream As IntPtr, ByVal loopMode As String) As Boolean
+    Private Declare Unicode Function fmod_SetLoopMode Lib "fmodce.dll" Alias "FSOUND_Stream_SetMode" (ByVal fStream As IntPtr, ByVal loopMode As Int32) As Boolean
     Private Declare Unicode Function fmod_SetBuffer Lib "fmodce.dll" Alias "FSOUND_Stream_SetBufferSize" (ByVal msBuffer As Int32) As Boolean
     Private Declare Unicode Function fmod_SetBufferNormal Lib "fmodce.dll" Alias "FSOUND_SetBufferSize" (ByVal msBuffer As Int32) As Boolean
     Private Declare Unicode Function fmod_SetStreamBuffer Lib "fmodce.dll" Alias "FSOUND_Stream_SetBufferProperties" (ByVal msBuffer As Int32, ByVal prebuff As Int32, ByVal rebuff As Int32) As Boolean
@@ -110,6 +110,7 @@ Public Module classDJmp3
     Dim tt As System.Threading.Thread
     Dim ttt As System.Threading.Thread
     Private WithEvents bPowerOff As clsPowerOff
+    Private gch As GCHandle
 
     ''' <summary>
     ''' Holds the deck number for the power-off thread, since the thread start takes no argument; 0
@@ -163,6 +164,8 @@ Public Module classDJmp3
         Dim stream As IntPtr = fmod_getStream(baseDeck(iDeck).Track.Filename)
         ' A handle of zero or less makes dj_StopDeck, dj_PauseDeck and dj_PauseFast do nothing.
         baseDeck(iDeck).SoundHandle = fmod_Open(stream, &H20, 0, 0)
+        'Release 'lock' on memory location.
+        If gch.IsAllocated Then gch.Free()
 
         baseDeck(iDeck).Track.TrackLength = fmod_GetLength(baseDeck(iDeck).SoundHandle)
         baseDeck(iDeck).Track.OrginalPitch = fmod_GetPitch(baseDeck(iDeck).Channel)
@@ -175,7 +178,7 @@ Public Module classDJmp3
         baseDeck(iDeck).TurnTable.OnPause = False
         baseDeck(iDeck).TurnTable.OnStutter = False
         baseDeck(iDeck).TurnTable.Stopped = True
-
+        Return baseDeck(iDeck).SoundHandle.ToInt32 > 0
     End Function
 
 
@@ -282,7 +285,7 @@ Public Module classDJmp3
                 fmod_Stop(baseDeck(iDeck).SoundHandle)
                 baseDeck(iDeck).TurnTable.PausePosition = baseDeck(iDeck).TurnTable.StutterPosition
                 bKeyFlag = False
-                ttt.Abort()
+                Thread.CurrentThread.Abort()
                 Exit For
             End If
             Thread.Sleep(2)
@@ -528,12 +531,15 @@ Public Module classDJmp3
                 baseDeck(iDeck).TurnTable.CurrentPitch = baseDeck(iDeck).TurnTable.CurrentTPitch
                 baseDeck(iDeck).TurnTable.onTToff = False
                 fmod_SetPitch(baseDeck(iDeck).Channel, baseDeck(iDeck).TurnTable.CurrentTPitch)
-                ' The old image is disposed before the off-state image is set.
-                frmDECKS.cmdPowerOff.Image.Dispose()
-                frmDECKS.cmdPowerOff.Image = frmDECKS.ILlights.Images(18)
-                frmDECKS.cmdPowerOff.SizeMode = PictureBoxSizeMode.StretchImage
+                ' The old image is disposed before the off-state image is set, on the deck screen's
+                ' own thread, where frmDECKS is the shown form.
+                Application.OpenForms("frmDECKS").Invoke(New MethodInvoker(Sub()
+                    frmDECKS.cmdPowerOff.Image.Dispose()
+                    frmDECKS.cmdPowerOff.Image = frmDECKS.ILlights.Images(18)
+                    frmDECKS.cmdPowerOff.SizeMode = PictureBoxSizeMode.StretchImage
+                End Sub))
                 Application.DoEvents()
-                tt.Abort()
+                Thread.CurrentThread.Abort()
                 Exit For
             End If
             Thread.Sleep(10)
@@ -615,7 +621,7 @@ Public Module classDJmp3
         Return fmod_SetLoop(baseDeck(iDeck).SoundHandle, loopStart, loopEnd)
     End Function
     Public Function dj_SetLoopMode(ByVal iDeck As Int32, ByVal eezMode As Int32) As Boolean
-        Return fmod_SetLoopMode(baseDeck(iDeck).SoundHandle, "FSOUND_LOOP_NORMAL")
+        Return fmod_SetLoopMode(baseDeck(iDeck).SoundHandle, eezMode)
     End Function
 
 #End Region
@@ -626,7 +632,7 @@ Public Module classDJmp3
         Dim stream As IntPtr
 
         ' Root the object in memory
-        Dim gch As GCHandle = GCHandle.Alloc(data, GCHandleType.Pinned)
+        gch = GCHandle.Alloc(data, GCHandleType.Pinned)
         ' Get the memory address of the string object.
         ' NOTE::023 NOT SURE THIS WORKS FOR NON NET CF 1.5
 
@@ -638,9 +644,6 @@ Public Module classDJmp3
             ' WTF you using .net 2 or higher for?
             stream = gch.AddrOfPinnedObject
         End If
-
-        'Release 'lock' on memory location.
-        If gch.IsAllocated Then gch.Free()
 
         Return stream
     End Function
@@ -675,9 +678,9 @@ Public Module classDJmp3
         End If
         ' "01-" is removed before "1-", which would otherwise leave a stray "0".
         sTitle = Replace(sTitle, "01-", "")
+        sTitle = Replace(sTitle, "aa-", "")
         sTitle = Replace(sTitle, "a-", "")
         sTitle = Replace(sTitle, "b-", "")
-        sTitle = Replace(sTitle, "aa-", "")
         sTitle = Replace(sTitle, "01-", "")
         sTitle = Replace(sTitle, "02-", "")
         sTitle = Replace(sTitle, "03-", "")

@@ -133,7 +133,7 @@ Public Class frmDECKS
         End Try
 
 
-        If tPos1 = baseDeck(1).Track.TrackLength Then
+        If tPos1 >= baseDeck(1).Track.TrackLength Then
             dj_StopDeck(1)
             cmdPlay.Image.Dispose()
             cmdPlay.Image = ILlights.Images(16)
@@ -425,7 +425,7 @@ NewBrowserDeck1:
 
             cmdLayer2(1)
         Else
-            lblDisplay2.Text = "File doesnt exist!"
+            lblDisplay1.Text = "File doesnt exist!"
         End If
 
         baseDeck(iCurrentDeck).HeadphoneMode = 1
@@ -1066,7 +1066,7 @@ NewBrowserDeck2:
                 ' Skipping deck 1 needs the crossfader above 230, and deck 2 below 25, on the
                 ' 0-255 scale.
                 If xFader > 230 Then
-                    If (baseDeck(iCurrentDeck).TurnTable.CurrentPosition) < baseDeck(iCurrentDeck).Track.TrackLength + iOrgP Then
+                    If (baseDeck(iCurrentDeck).TurnTable.CurrentPosition) < baseDeck(iCurrentDeck).Track.TrackLength - iOrgP Then
                         lblPitch2.Text = "Forward"
                         ' The step is one OrginalPitch in position units, and rewind is 1.3 times
                         ' that. At 44100 that is 44100 forward and 57330 back. Ticks between
@@ -1076,7 +1076,7 @@ NewBrowserDeck2:
                 End If
             ElseIf iCurrentDeck = 2 Then
                 If xFader < 25 Then
-                    If (baseDeck(iCurrentDeck).TurnTable.CurrentPosition) < baseDeck(iCurrentDeck).Track.TrackLength + iOrgP Then
+                    If (baseDeck(iCurrentDeck).TurnTable.CurrentPosition) < baseDeck(iCurrentDeck).Track.TrackLength - iOrgP Then
                         lblPitch2.Text = "Forward"
                         dj_SetPosition(iCurrentDeck, baseDeck(iCurrentDeck).TurnTable.CurrentPosition + iOrgP)
                     End If
@@ -1226,7 +1226,7 @@ NewBrowserDeck2:
                     varX = ofd.ShowDialog
                     ofd.Dispose()
                 Catch ex As Exception
-                    lblDisplay1.Text = ex.InnerException.Message.ToString
+                    lblDisplay1.Text = If(ex.InnerException, ex).Message.ToString
                 End Try
 
 
@@ -1529,9 +1529,8 @@ NewBrowserDeck2:
     End Sub
 
     Private Sub PitchKnob_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PitchKnob.DoubleClick
-        ' This is a fixed top rather than one derived from xPitchTop and xPitchBottom as in
-        ' PitchKnob_Reset.
-        PitchKnob.Top = 510
+        ' The knob goes back to the middle of its travel in either skin.
+        PitchKnob_Reset()
         MouseY = PitchKnob.Top
         dj_SetPitch(iCurrentDeck, baseDeck(iCurrentDeck).Track.OrginalPitch)
     End Sub
@@ -1716,7 +1715,7 @@ NewBrowserDeck2:
         Dim iOrgP As Integer = baseDeck(iCurrentDeck).Track.OrginalPitch * 1.1
         If iCurrentDeck = 1 Then
             If xFader > 230 Then
-                If (baseDeck(iCurrentDeck).TurnTable.CurrentPosition) < baseDeck(iCurrentDeck).Track.TrackLength + iOrgP Then
+                If (baseDeck(iCurrentDeck).TurnTable.CurrentPosition) < baseDeck(iCurrentDeck).Track.TrackLength - iOrgP Then
                     bFwd = True
                     tmrSkip.Enabled = True
                     lblPitch2.Text = "Forward"
@@ -1725,7 +1724,7 @@ NewBrowserDeck2:
             End If
         ElseIf iCurrentDeck = 2 Then
             If xFader < 25 Then
-                If (baseDeck(iCurrentDeck).TurnTable.CurrentPosition) < baseDeck(iCurrentDeck).Track.TrackLength + iOrgP Then
+                If (baseDeck(iCurrentDeck).TurnTable.CurrentPosition) < baseDeck(iCurrentDeck).Track.TrackLength - iOrgP Then
                     bFwd = True
                     tmrSkip.Enabled = True
                     lblPitch2.Text = "Forward"

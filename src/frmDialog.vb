@@ -81,10 +81,6 @@ Partial Public Class frmDialog
             tPath = ReturnParent(ListFolderCurrent(0))
         End If
 
-        If ListFolderCurrent(0) <> "" Then
-            mSettings.LastDir = ListFolderCurrent(0)
-        End If
-
         ' Any path without ".MP3" in it, in any case, is treated as a folder. For example,
         ' "\Music\Set.mp3" loads as a track and "\Music" is opened.
         If InStr(UCase(tPath), ".MP3") = 0 Then
@@ -96,9 +92,11 @@ Partial Public Class frmDialog
 
             ListSubDirectory(tPath)
             GetFileList(tPath)
+            If ListFolderCurrent(0) <> "" Then
+                mSettings.LastDir = ListFolderCurrent(0)
+            End If
 
 
-            bBusy = False
             lblWait.Visible = False : Application.DoEvents()
         Else
 
@@ -207,7 +205,7 @@ Partial Public Class frmDialog
 
     Private Sub mnuRescan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRescan.Click
 
-        ' This drops the cached list for mSettings.LastDir, which is updated on each selection.
+        ' This drops the cached list for mSettings.LastDir, which is updated on each folder opened.
         RemoveBuffer(mSettings.LastDir)
 
         MsgBox("Next time you load this folder the files will be re-scanned")

@@ -110,7 +110,7 @@ Public Class frmScratch
             If baseDeck(iCurrentDeck).TurnTable.CurrentPitch > 0 Then
                 dj_SetVol(iCurrentDeck, CInt(0.005 * (baseDeck(iCurrentDeck).TurnTable.CurrentPitch)))
             Else
-                dj_SetVol(iCurrentDeck, CInt(0.0 - (baseDeck(iCurrentDeck).TurnTable.CurrentPitch)))
+                dj_SetVol(iCurrentDeck, CInt(0.005 * (0 - baseDeck(iCurrentDeck).TurnTable.CurrentPitch)))
 
 
             End If

@@ -63,11 +63,9 @@ Module modDialog
             Dim afArrayOfFiles() As System.IO.FileInfo = ParentDir.GetFiles("*.mp3")
 
 
-            Dim writeStream As New System.IO.FileStream(sDir & "\hdj.dat", System.IO.FileMode.Create, System.IO.FileAccess.Write)
-            Dim streamWriter As New System.IO.StreamWriter(writeStream)
             For Each CurrentFile In afArrayOfFiles
                 sItem = System.Math.Round(CurrentFile.Length / 1024).ToString
-                If Microsoft.VisualBasic.Right(CurrentFile.FullName, 4) = ".mp3" Then
+                If UCase(Microsoft.VisualBasic.Right(CurrentFile.FullName, 4)) = ".MP3" Then
                     ReDim Preserve ListMP3(UBound(ListMP3) + 1)
                     ListMP3(UBound(ListMP3)) = New classMP3file
                     ListMP3(UBound(ListMP3)).FileName = CurrentFile.Name
@@ -83,6 +81,8 @@ Module modDialog
                 End If
             Next CurrentFile
             SortClass_byShortname()
+            Dim writeStream As New System.IO.FileStream(sDir & "\hdj.dat", System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            Dim streamWriter As New System.IO.StreamWriter(writeStream)
             For j = 1 To UBound(ListMP3)
                 streamWriter.WriteLine(ListMP3(j).FileName)
                 streamWriter.WriteLine(ListMP3(j).FullFilename)
@@ -192,7 +192,6 @@ Module modDialog
                 End If
             Next
         Catch ex As Exception
-            Call ListSubDirectories(di.FullName)
             System.Windows.Forms.Application.DoEvents()
         End Try
     End Sub

@@ -202,8 +202,9 @@ Public Class classRegistry
         oKey = oReg.OpenSubKey(sPath, False)
 
         If Not oKey Is Nothing Then
-            Return (oKey.GetValue("")).ToString
-
+            GetReg = (oKey.GetValue("")).ToString
+            oKey.Close()
+            Exit Function
         End If
         Return "\"
     End Function
@@ -223,12 +224,13 @@ Public Class classRegistry
         oKey = oReg.OpenSubKey(sPath, True)
 
         If oKey Is Nothing Then
-            oReg.CreateSubKey(sPath)
+            oReg.CreateSubKey(sPath).Close()
             oKey = oReg.OpenSubKey(sPath, True)
 
         End If
 
         oKey.SetValue("", Value)
+        oKey.Close()
 
     End Sub
 

@@ -10,15 +10,20 @@ Public Class DeckRuleTests
     <Fact>
     Sub PauseRampStopsTheDeckAndItResumesWhereItWasPaused()
         Ui.Run(Sub()
-                   QuietDecks()
+                   LoadTrack(QuietDecks(), 2, 30)
                    dj_PlayDeck(1)
+                   dj_PlayDeck(2)
                    Wait(500)
                    dj_PauseDeck(1)
                    Dim pressedAt As Integer = baseDeck(1).TurnTable.StutterPosition
+                   ' The second deck is paused while the first one still slows down.
+                   Wait(150)
+                   dj_PauseDeck(2)
                    Wait(800)
                    Assert.True(dj_GetPosition(1) > pressedAt)
                    Assert.Equal(pressedAt, baseDeck(1).TurnTable.PausePosition)
-                   Assert.Equal(44100, dj_GetPitch(1))
+                   Assert.Equal({44100, 44100}, {dj_GetPitch(1), dj_GetPitch(2)})
+                   Assert.Equal(baseDeck(2).TurnTable.StutterPosition, baseDeck(2).TurnTable.PausePosition)
                    dj_PlayDeck(1)
                    Assert.InRange(dj_GetPosition(1), pressedAt, pressedAt + 500)
                    Assert.False(baseDeck(1).TurnTable.OnPause)
@@ -30,7 +35,7 @@ Public Class DeckRuleTests
         Ui.Run(Sub()
                    Dim decks As frmDECKS = QuietDecks()
                    Fire(decks.cmdPlay, "MouseDown")
-                   Wait(1300)
+                   WaitFor(Function() Not bKeyFlag)
                    Fire(decks.cmdPlay, "MouseDown")
                    Wait(800)
                    Dim pausedAt As Integer = baseDeck(1).TurnTable.PausePosition

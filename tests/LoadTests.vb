@@ -149,6 +149,12 @@ Public Class LoadTests
         Assert.Equal("Track.MP3", FormatNames("a-Track.MP3"))
         Assert.Equal("deep groove.mp3", FormatNames("05-deep_groove.mp3", True))
 
+        ' A folder where the list file cannot be written, as on read-only media, still lists its tracks.
+        Dim readOnlyMedia As String = NewFolder("readonly")
+        WriteMp3(Path.Combine(readOnlyMedia, "a.mp3"), 1)
+        Directory.CreateDirectory(Path.Combine(readOnlyMedia, "hdj.dat"))
+        Assert.Equal(1, GetFileList(readOnlyMedia))
+
         Assert.Equal("\Music", ReturnParent("\Music\House"))
         Assert.Equal("\", ReturnParent("\Music"))
         Assert.Equal("/tmp/set", ReturnParent("/tmp/set/a.mp3"))
