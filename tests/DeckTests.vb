@@ -207,6 +207,7 @@ Public Class DeckTests
                    Dim decks As frmDECKS = StartDecks()
                    LoadTrack(decks, 1, 30)
                    Fire(decks.cmdPlay, "MouseDown")
+                   WaitFor(Function() Not bKeyFlag)
                    dj_SetPitch(1, 8000)
                    Fire(decks.cmdPowerOff, "Click")
                    Assert.True(baseDeck(1).TurnTable.onTToff)
@@ -225,6 +226,7 @@ Public Class DeckTests
                    Fire(decks.cmdPowerOff, "Click")
                    Assert.True(baseDeck(1).TurnTable.onTToff)
                    WaitFor(Function() Not baseDeck(1).TurnTable.onTToff)
+                   Wait(300)
 
                    ' dj_PowerOff's own ramp puts the shown light back itself.
                    decks.tmr100.Enabled = False
