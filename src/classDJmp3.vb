@@ -552,7 +552,7 @@ Public Module classDJmp3
     ''' <summary>
     ''' Runs when clsPowerOff finishes and does the same reset as the end of dj_PowerOffThread.
     ''' </summary>
-    Sub zThreadComplete() Handles bPowerOff.ThreadComplete
+    Sub bPowerOff_ThreadComplete() Handles bPowerOff.ThreadComplete
 
         Dim iDeck As Int32 = bPowerOff.SetDeck
 
@@ -591,7 +591,7 @@ Public Module classDJmp3
 
     ''' <summary>
     ''' Same guard and light as dj_PowerOff, but the ramp runs in a clsPowerOff on its own thread and
-    ''' zThreadComplete stops the deck; the worker thread touches no form.
+    ''' bPowerOff_ThreadComplete stops the deck; the worker thread touches no form.
     ''' </summary>
     Public Sub dj_PowerOff2(ByVal iDeck As Int32)
 
@@ -620,8 +620,8 @@ Public Module classDJmp3
     Public Function dj_SetLoop(ByVal iDeck As Int32, ByVal loopStart As Int32, ByVal loopEnd As Int32) As Boolean
         Return fmod_SetLoop(baseDeck(iDeck).SoundHandle, loopStart, loopEnd)
     End Function
-    Public Function dj_SetLoopMode(ByVal iDeck As Int32, ByVal eezMode As Int32) As Boolean
-        Return fmod_SetLoopMode(baseDeck(iDeck).SoundHandle, eezMode)
+    Public Function dj_SetLoopMode(ByVal iDeck As Int32, ByVal loopMode As Int32) As Boolean
+        Return fmod_SetLoopMode(baseDeck(iDeck).SoundHandle, loopMode)
     End Function
 
 #End Region
@@ -653,7 +653,7 @@ Public Module classDJmp3
     ''' Returns as soon as the process starts; nothing waits for it to exit. An empty sWorkingDir
     ''' leaves the working directory unset.
     ''' </summary>
-    Sub RunAndWait(ByVal sProgram As String, ByVal Args As String, Optional ByVal sWorkingDir As String = "")
+    Sub RunProgram(ByVal sProgram As String, ByVal Args As String, Optional ByVal sWorkingDir As String = "")
         ' executes a program
         Dim myProcessStartInfo As New System.Diagnostics.ProcessStartInfo
         myProcessStartInfo.FileName = sProgram

@@ -49,7 +49,7 @@
         Me.PitchKnob = New System.Windows.Forms.PictureBox
         Me.tmrAutoFade = New System.Windows.Forms.Timer
         Me.tmrKeyWait = New System.Windows.Forms.Timer
-        Me.tmrPowerOff = New System.Windows.Forms.Timer
+        Me.tmrSplash = New System.Windows.Forms.Timer
         Me.tmrSkip = New System.Windows.Forms.Timer
         Me.lblDisplay1 = New System.Windows.Forms.LinkLabel
         Me.lblDisplay2 = New System.Windows.Forms.LinkLabel
@@ -329,10 +329,10 @@
         '
         Me.tmrKeyWait.Interval = 1200
         '
-        'tmrPowerOff
+        'tmrSplash
         '
-        Me.tmrPowerOff.Enabled = True
-        Me.tmrPowerOff.Interval = 3500
+        Me.tmrSplash.Enabled = True
+        Me.tmrSplash.Interval = 3500
         '
         'lblDisplay1
         '
@@ -512,7 +512,7 @@
     Friend WithEvents PitchKnob As System.Windows.Forms.PictureBox
     Friend WithEvents tmrAutoFade As System.Windows.Forms.Timer
     Friend WithEvents tmrKeyWait As System.Windows.Forms.Timer
-    Friend WithEvents tmrPowerOff As System.Windows.Forms.Timer
+    Friend WithEvents tmrSplash As System.Windows.Forms.Timer
     Friend WithEvents tmrSkip As System.Windows.Forms.Timer
     Friend WithEvents lblDisplay1 As System.Windows.Forms.LinkLabel
     Friend WithEvents lblDisplay2 As System.Windows.Forms.LinkLabel

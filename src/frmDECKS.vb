@@ -16,7 +16,7 @@ Public Class frmDECKS
     Dim xPitchBottom As Integer = 595
     Dim DisplayMode As Integer = 0 ' 0 = manu/instructive display 1 = pitch nudge display
     Dim FadeHolder As Integer = 0
-    Dim iLastFolder As String = "" 'memory variable for the last accessed folder
+    Dim sLastFolder As String = "" 'memory variable for the last accessed folder
     Dim iPlatter As Integer = 1
     Dim iPlatterMem As Integer = 1
     Dim bMouseDown As Boolean = False ' for testing for the drag operations
@@ -380,11 +380,11 @@ Public Class frmDECKS
 
         iCurrentDeck = 1
 
-        iLastFolder = mSettings.LastDir
+        sLastFolder = mSettings.LastDir
 
 
-        If iLastFolder <> "" Then
-            tDefaultDir = iLastFolder
+        If sLastFolder <> "" Then
+            tDefaultDir = sLastFolder
         Else
             tDefaultDir = "\"
         End If
@@ -409,7 +409,7 @@ NewBrowserDeck1:
             baseDeck(1).Track.TrackName = UCase(FormatNames(System.IO.Path.GetFileName(sSelectedFile), False))
 
             mSettings.LastDir = ReturnParent(sSelectedFile)
-            iLastFolder = ReturnParent(sSelectedFile)
+            sLastFolder = ReturnParent(sSelectedFile)
 
             baseDeck(1).Track.Filename = sSelectedFile
             baseDeck(1).TurnTable.Stopped = True
@@ -448,10 +448,10 @@ NewBrowserDeck1:
         End If
 
         iCurrentDeck = 2
-        iLastFolder = mSettings.LastDir
+        sLastFolder = mSettings.LastDir
 
-        If iLastFolder <> "" Then
-            tDefaultDir = iLastFolder
+        If sLastFolder <> "" Then
+            tDefaultDir = sLastFolder
         Else
             tDefaultDir = "\"
         End If
@@ -479,7 +479,7 @@ NewBrowserDeck2:
             baseDeck(2).Track.Filename = sSelectedFile
 
             mSettings.LastDir = ReturnParent(sSelectedFile)
-            iLastFolder = ReturnParent(sSelectedFile)
+            sLastFolder = ReturnParent(sSelectedFile)
 
             baseDeck(2).TurnTable.Stopped = True
             dj_SetDeck(2)
@@ -1018,24 +1018,24 @@ NewBrowserDeck2:
         Else
             Platter.Visible = True
         End If
-        Dim xR As Integer
+        Dim iFrameStep As Integer
         ' Frames advanced per 90 ms tick: 3, 2 or 1 by range mode. An iRangeMode outside 1..3
-        ' leaves xR at 0 and the platter still.
+        ' leaves iFrameStep at 0 and the platter still.
         If iRangeMode = 1 Then
-            xR = 3
+            iFrameStep = 3
         ElseIf iRangeMode = 2 Then
-            xR = 2
+            iFrameStep = 2
         ElseIf iRangeMode = 3 Then
-            xR = 1
+            iFrameStep = 1
         End If
 
         If baseDeck(iCurrentDeck).TurnTable.Stopped = False And baseDeck(iCurrentDeck).TurnTable.OnPause = False Then
             ' The 36 frames are 0 to 35. A step that would pass 35 wraps to 0, so from 33 at step
             ' 3 frame 35 is skipped.
-            If iPlatter + xR > 35 Then
+            If iPlatter + iFrameStep > 35 Then
                 iPlatter = 0
             Else
-                iPlatter += xR
+                iPlatter += iFrameStep
             End If
 
             Platter.Image.Dispose()
@@ -1270,12 +1270,12 @@ NewBrowserDeck2:
     ''' <summary>
     ''' Runs once, 3500 ms after start, to hide the splash.
     ''' </summary>
-    Private Sub PowerOff_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrPowerOff.Tick
+    Private Sub tmrSplash_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrSplash.Tick
         Splash.Visible = False
         Splash.Image.Dispose()
         lblVersion.Visible = False
-        tmrPowerOff.Enabled = False
-        tmrPowerOff.Interval = 500
+        tmrSplash.Enabled = False
+        tmrSplash.Interval = 500
     End Sub
 
     Private Sub PunchRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -1349,8 +1349,8 @@ NewBrowserDeck2:
 
     Private Sub tmrAutoFade_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrAutoFade.Tick
 
-        Dim iAs As Integer = 1
-        ' MoveXfader adds iAs pixels to MouseX and then overwrites xFader from the knob position.
+        Dim iStep As Integer = 1
+        ' MoveXfader adds iStep pixels to MouseX and then overwrites xFader from the knob position.
         ' The increment above is replaced, and the end test sees the scaled 0-255 value.
         MouseX = xKnob.Left + 21
         'adjust MouseX by 21 pixels so it works with MoveXfader
@@ -1358,15 +1358,15 @@ NewBrowserDeck2:
 
         If FadeLeft = False Then
             'fade to right
-            xFader += iAs
-            MoveXfader(iAs)
+            xFader += iStep
+            MoveXfader(iStep)
             If xFader >= 254 Then
                 tmrAutoFade.Enabled = False
                 cmdAutofade.Image = ILlights.Images(20)
             End If
         Else
-            xFader -= iAs
-            MoveXfader(-iAs)
+            xFader -= iStep
+            MoveXfader(-iStep)
             If xFader <= 0 Then
                 tmrAutoFade.Enabled = False
                 cmdAutofade.Image = ILlights.Images(20)
@@ -1468,13 +1468,13 @@ NewBrowserDeck2:
         'changes MoveXfader from standlone pos to "last" pos
         Dim xTemp As Integer
         Dim NewMouseX As Integer
-        Dim imageFormat As Integer
+        Dim iKnobOffset As Integer
         'this is needed to be deducted from the new pos
         'due to the fact when a user clicks on the fader
         'the fader moves to the pos of the mouse click
         'thus adjust the controls width so we get a "real" width position
         Dim newPos As Integer 'this is the return value from mouserpos /255 x 100
-        imageFormat = -21
+        iKnobOffset = -21
         Dim MaxMove As Integer 'sizeX
         Dim MinMove As Integer 'sizeY
         MaxMove = xFaderMaxRight
@@ -1517,7 +1517,7 @@ NewBrowserDeck2:
         End If
         xFader = newPos 'HARD MOVE this puppy ** very important!
 
-        xKnob.Left = NewMouseX + imageFormat
+        xKnob.Left = NewMouseX + iKnobOffset
         'changes the faders actual pos to where it but be
         dj_SetFade(newPos) 'the streamer rewrites the window with its new values     
         MouseX = xKnob.Left
@@ -1640,8 +1640,8 @@ NewBrowserDeck2:
 
         ' With CurrentPitch 44100, SetupPitch gives PitchLo 40572 and PitchHi 47628, a delta of
         ' 7056. The middle (0.5) gives 44100 and the top gives 40572.
-        Dim IPT As Integer = PitchDelta * icalcPerc
-        NewPitch = PitchLo + IPT
+        Dim iPitchOffset As Integer = PitchDelta * icalcPerc
+        NewPitch = PitchLo + iPitchOffset
 
 
         PitchKnob.Top = NewMouseY

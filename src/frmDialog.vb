@@ -159,7 +159,7 @@ Partial Public Class frmDialog
         If classDJmp3.LSmixer1 = True Then mnuMixerMode.Checked = True Else mnuMixerMode.Checked = False
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHandsetMode.Click
+    Private Sub mnuHandsetMode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHandsetMode.Click
         classDJmp3.LSsplit1 = False : classDJmp3.LSmode = True : classDJmp3.LSmixer1 = False
         mnuHandsetMode.Checked = True
         mnuMixerMode.Checked = False
@@ -168,7 +168,7 @@ Partial Public Class frmDialog
         mSettings.OutputType = 0
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSplit1Mode.Click
+    Private Sub mnuSplit1Mode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSplit1Mode.Click
         classDJmp3.LSmode = False : classDJmp3.LSsplit1 = True : classDJmp3.LSmixer1 = False
         mnuHandsetMode.Checked = False
         mnuMixerMode.Checked = False
