@@ -713,7 +713,7 @@ Public Module classDJmp3
     ''' </summary>
     Private Function fmod_getStream_New(ByVal filename As String) As IntPtr
         Dim data() As Byte = System.Text.Encoding.Default.GetBytes(filename & vbNullChar)
-        Dim BufferHandle As IntPtr = LocalAlloc(CInt(Convert.ToUInt32(LMEM_ZEROINIT)), CInt(Convert.ToUInt32(data.Length)))
+        Dim BufferHandle As IntPtr = LocalAlloc(LMEM_ZEROINIT, data.Length)
 
         If Not BufferHandle.Equals(IntPtr.Zero) Then
             Marshal.Copy(data, 0, BufferHandle, data.Length)

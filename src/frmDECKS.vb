@@ -389,13 +389,12 @@ Public Class frmDECKS
             tDefaultDir = "\"
         End If
 NewBrowserDeck1:
-        Dim varX As String
         Dim ofd As frmDialog
         Dim tTxt As String = lblDisplay1.Text 'backup old text
         lblDisplay1.Text = "Please wait... searching for mp3s..."
         Application.DoEvents()
         ofd = New frmDialog
-        varX = ofd.ShowDialog
+        ofd.ShowDialog()
         lblDisplay1.Text = tTxt 'return back browse name
         ' An empty sSelectedFile after the dialog leaves the deck as it was.
         If sSelectedFile = "" Then
@@ -456,7 +455,6 @@ NewBrowserDeck1:
             tDefaultDir = "\"
         End If
 NewBrowserDeck2:
-        Dim varX As String
         Dim ofd As frmDialog
 
         Dim tTxt As String = lblDisplay2.Text 'backup old text
@@ -464,7 +462,7 @@ NewBrowserDeck2:
         Application.DoEvents()
 
         ofd = New frmDialog
-        varX = ofd.ShowDialog
+        ofd.ShowDialog()
 
         lblDisplay2.Text = tTxt 'return back browse name
         If sSelectedFile = "" Then
@@ -774,7 +772,7 @@ NewBrowserDeck2:
     Private Sub pTpu1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pTpu1.MouseMove
 
         If PlatterMode = 0 Then Exit Sub
-        Dim liScratch As Integer, xScratch As Integer
+        Dim liScratch As Integer
 
         ' xTemp is the pixels moved since the last move event, downward positive. ScratchPos is
         ' updated each event, so the pitch follows drag speed. At 4000 per pixel, 23 or more
@@ -794,7 +792,6 @@ NewBrowserDeck2:
 
         dj_SetPitch(iCurrentDeck, liScratch)
         ScratchPos = e.Y
-        xScratch = scratchrange - e.Y
     End Sub
 
     Private Sub pTpu1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pTpu1.MouseUp
@@ -1219,14 +1216,13 @@ NewBrowserDeck2:
                 tmrPlatter.Enabled = False
 
                 Try
-                    Dim varX As String
                     Dim ofd As frmScratch
 
                     ofd = New frmScratch
-                    varX = ofd.ShowDialog
+                    ofd.ShowDialog()
                     ofd.Dispose()
                 Catch ex As Exception
-                    lblDisplay1.Text = If(ex.InnerException, ex).Message.ToString
+                    lblDisplay1.Text = If(ex.InnerException, ex).Message
                 End Try
 
 

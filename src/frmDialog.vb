@@ -100,12 +100,9 @@ Partial Public Class frmDialog
             lblWait.Visible = False : Application.DoEvents()
         Else
 
-            Dim tempstr As String
-            tempstr = tPath
-
             ' Cached folder lists can outlive the files they name, so the file is checked before
             ' it is loaded.
-            If System.IO.File.Exists(tempstr) = False Then
+            If System.IO.File.Exists(tPath) = False Then
                 MsgBox("The file no longer exists, suggest a rescan!")
                 bBusy = False
                 Exit Sub
